@@ -1,0 +1,55 @@
+Imports Xunit
+
+''' <summary>
+''' Runs SyvaNex.exe in a new folder that stands for the C: root, with the service LORLELORAgent
+''' installed and running. SyvaNex never closes its hidden form, so each test ends the process.
+''' </summary>
+Public Class SyvaNexTests
+    Private Shared Function NewRoot() As String
+        Dim root = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(root)
+        File.WriteAllText(Path.Combine(root, "LORLELORAgent"), "Running")
+        Return root
+    End Function
+
+    Private Shared Function RunUntil(root As String, done As Func(Of Boolean)) As Boolean
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "SyvaNex.exe") & """") With {.WorkingDirectory = root, .UseShellExecute = False}
+        Using syvanex = Process.Start(start)
+            Try
+                Dim ends = DateTime.Now.AddSeconds(60)
+                Do Until done()
+                    If DateTime.Now > ends Then Return False
+                    Threading.Thread.Sleep(200)
+                Loop
+                Return True
+            Finally
+                syvanex.Kill()
+            End Try
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub S1_ReplacesAgentAndRestartsService()
+        Dim root = NewRoot()
+        Dim download = Path.Combine(root, "C:\LORLELOR\downloads\NewLORLELORAgent.exe")
+        Dim agent = Path.Combine(root, "C:\lorlelor\LORLELORAgent.exe")
+        File.WriteAllText(download, "new")
+        File.WriteAllText(agent, "old")
+
+        Assert.True(RunUntil(root, Function() Not File.Exists(download) AndAlso File.ReadAllText(Path.Combine(root, "LORLELORAgent")) = "Running"))
+        Assert.Equal("new", File.ReadAllText(agent))
+    End Sub
+
+    <Fact>
+    Public Sub S2_ReplacesTicketingAndLogsFailedStart()
+        Dim root = NewRoot()
+        Dim download = Path.Combine(root, "C:\LORLELOR\downloads\Ticketing.exe")
+        Dim log = Path.Combine(root, "C:\LORLELOR\log.txt")
+        File.WriteAllText(download, "new")
+        File.WriteAllText(Path.Combine(root, "C:\LORLELOR\Ticketing.exe"), "old")
+
+        Assert.True(RunUntil(root, Function() Not File.Exists(download)))
+        Assert.Equal("new", File.ReadAllText(Path.Combine(root, "C:\LORLELOR\Ticketing.exe")))
+        Assert.Contains("Update Ticketing:", File.ReadAllText(log))
+    End Sub
+End Class
