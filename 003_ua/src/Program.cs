@@ -15,6 +15,9 @@ namespace ua
         {
             try
             {
+                // Without a downloaded update there is nothing to install
+                if (!File.Exists(sourcePath)) return;
+
                 // Stop the service
                 using (ServiceController sc = new ServiceController("LORLELORAgent"))
                 {

@@ -42,6 +42,18 @@ namespace ua.Tests
         }
 
         [Fact]
+        public void U1_WithoutDownloadKeepsAgentAndService()
+        {
+            File.WriteAllText(Path.Combine(root, "LORLELORAgent"), "Running");
+            File.Delete(Path.Combine(root, @"C:\lorlelor\downloads\NewLORLELORAgent.exe"));
+
+            RunUa();
+
+            Assert.Equal("old", File.ReadAllText(Path.Combine(root, @"C:\lorlelor\LORLELORAgent.exe")));
+            Assert.Equal("Running", File.ReadAllText(Path.Combine(root, "LORLELORAgent")));
+        }
+
+        [Fact]
         public void U1_WithoutServiceLogsErrorAndLeavesFiles()
         {
             RunUa();
