@@ -13,12 +13,15 @@ Public Class Form1
 
         ' Handle Ticketing update
         UpdateTicketing()
+
+        ' Both updates are done: closing the main form ends the program
+        Me.Close()
     End Sub
 
     Private Sub UpdateAgent()
         If File.Exists("C:\LORLELOR\downloads\NewLORLELORAgent.exe") Then
             Try
-                ServiceController1.Stop()
+                If ServiceController1.Status = ServiceProcess.ServiceControllerStatus.Running Then ServiceController1.Stop()
                 Dim timeout As TimeSpan = TimeSpan.FromSeconds(60)
                 ServiceController1.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, timeout)
 
@@ -28,7 +31,11 @@ Public Class Form1
                 ServiceController1.Start()
             Catch ex As Exception
                 LogError("Copy New Version: " & ex.Message)
-                ServiceController1.Start()
+                Try
+                    ServiceController1.Start()
+                Catch startEx As Exception
+                    LogError("Start Service: " & startEx.Message)
+                End Try
             End Try
 
         End If

@@ -2,7 +2,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Runs SyvaNex.exe in a new folder that stands for the C: root, with the service LORLELORAgent
-''' installed and running. SyvaNex never closes its hidden form, so each test ends the process.
+''' installed and running. SyvaNex closes its hidden form once both updates are done.
 ''' </summary>
 Public Class SyvaNexTests
     Private Shared Function NewRoot() As String
@@ -12,19 +12,13 @@ Public Class SyvaNexTests
         Return root
     End Function
 
-    Private Shared Function RunUntil(root As String, done As Func(Of Boolean)) As Boolean
+    ''' <summary>True when SyvaNex ends by itself within a minute; else it is killed.</summary>
+    Private Shared Function RunToEnd(root As String) As Boolean
         Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "SyvaNex.exe") & """") With {.WorkingDirectory = root, .UseShellExecute = False}
         Using syvanex = Process.Start(start)
-            Try
-                Dim ends = DateTime.Now.AddSeconds(60)
-                Do Until done()
-                    If DateTime.Now > ends Then Return False
-                    Threading.Thread.Sleep(200)
-                Loop
-                Return True
-            Finally
-                syvanex.Kill()
-            End Try
+            If syvanex.WaitForExit(60000) Then Return True
+            syvanex.Kill()
+            Return False
         End Using
     End Function
 
@@ -36,7 +30,9 @@ Public Class SyvaNexTests
         File.WriteAllText(download, "new")
         File.WriteAllText(agent, "old")
 
-        Assert.True(RunUntil(root, Function() Not File.Exists(download) AndAlso File.ReadAllText(Path.Combine(root, "LORLELORAgent")) = "Running"))
+        Assert.True(RunToEnd(root))
+        Assert.False(File.Exists(download))
+        Assert.Equal("Running", File.ReadAllText(Path.Combine(root, "LORLELORAgent")))
         Assert.Equal("new", File.ReadAllText(agent))
     End Sub
 
@@ -48,7 +44,8 @@ Public Class SyvaNexTests
         File.WriteAllText(download, "new")
         File.WriteAllText(Path.Combine(root, "C:\LORLELOR\Ticketing.exe"), "old")
 
-        Assert.True(RunUntil(root, Function() Not File.Exists(download)))
+        Assert.True(RunToEnd(root))
+        Assert.False(File.Exists(download))
         Assert.Equal("new", File.ReadAllText(Path.Combine(root, "C:\LORLELOR\Ticketing.exe")))
         Assert.Contains("Update Ticketing:", File.ReadAllText(log))
     End Sub
