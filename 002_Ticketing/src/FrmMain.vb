@@ -94,6 +94,8 @@ Public Class FrmMain
             file.Close()
         End Try
 
+        ' The icon shown until now is released once its replacement is set.
+        Dim previousIcon As Icon = NotifyIcon1.Icon
         Try
             ' Any failure, including an error status (WebException), shows the offline icon.
             ' Closing the response returns the connection to the pool.
@@ -104,6 +106,7 @@ Public Class FrmMain
             NotifyIcon1.Icon = New Icon(Me.GetType(), "offline.ico")
             NotifyIcon1.Text = "Cannot connect to server"
         End Try
+        previousIcon.Dispose()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
