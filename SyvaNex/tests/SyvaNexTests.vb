@@ -23,7 +23,7 @@ Public Class SyvaNexTests
     End Function
 
     <Fact>
-    Public Sub S1_ReplacesAgentAndRestartsService()
+    Public Sub ReplacesAgentAndRestartsService()
         Dim root = NewRoot()
         Dim download = Path.Combine(root, "C:\LORLELOR\downloads\NewLORLELORAgent.exe")
         Dim agent = Path.Combine(root, "C:\lorlelor\LORLELORAgent.exe")
@@ -37,7 +37,7 @@ Public Class SyvaNexTests
     End Sub
 
     <Fact>
-    Public Sub S2_ReplacesTicketingAndLogsFailedStart()
+    Public Sub ReplacesTicketingAndLogsFailedStart()
         Dim root = NewRoot()
         Dim download = Path.Combine(root, "C:\LORLELOR\downloads\Ticketing.exe")
         Dim log = Path.Combine(root, "C:\LORLELOR\log.txt")

@@ -39,7 +39,7 @@ Public Class TicketingTests
     End Function
 
     <Fact>
-    Public Sub T1_StartNeedsAgentIDAndDeletesTicketingOriginal()
+    Public Sub StartNeedsAgentIDAndDeletesTicketingOriginal()
         For Each agentID In {Nothing, "A-42"}
             Dim root = NewRoot(agentID)
             Dim original = Path.Combine(root, "c:\lorlelor\ticketingOriginal.txt")
@@ -58,7 +58,7 @@ Public Class TicketingTests
     End Sub
 
     <Fact>
-    Public Sub T3_TickWithDownloadStartsSyvanex()
+    Public Sub TickWithDownloadStartsSyvanex()
         Dim root = NewRoot("A-42")
         File.WriteAllText(Path.Combine(root, "C:\lorlelor\downloads\ticketing.exe"), "")
         Using ticketing = StartMono(root, """" & TicketingExe & """")
@@ -71,7 +71,7 @@ Public Class TicketingTests
     End Sub
 
     <Fact>
-    Public Sub T4_TickWithoutServerShowsOffline()
+    Public Sub TickWithoutServerShowsOffline()
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(NewRoot("A-42"), "reg"))
         Dim context As New MyContext()
         Dim form = CType(context.MainForm, FrmMain)
@@ -84,7 +84,7 @@ Public Class TicketingTests
     End Sub
 
     <Fact>
-    Public Sub T6_InstallerLogsFailedStartInInstallFolder()
+    Public Sub InstallerLogsFailedStartInInstallFolder()
         Dim root = NewRoot(Nothing)
         File.Copy(TicketingExe, Path.Combine(root, "Ticketing.exe"))
         Using installutil = StartMono(root, "/usr/lib/mono/4.5/installutil.exe Ticketing.exe")

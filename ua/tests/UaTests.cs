@@ -30,7 +30,7 @@ namespace ua.Tests
         }
 
         [Fact]
-        public void U1_ReplacesAgentAndRestartsService()
+        public void ReplacesAgentAndRestartsService()
         {
             File.WriteAllText(Path.Combine(root, "LORLELORAgent"), "Running");
 
@@ -42,7 +42,7 @@ namespace ua.Tests
         }
 
         [Fact]
-        public void U1_WithoutDownloadKeepsAgentAndService()
+        public void WithoutDownloadKeepsAgentAndService()
         {
             File.WriteAllText(Path.Combine(root, "LORLELORAgent"), "Running");
             File.Delete(Path.Combine(root, @"C:\lorlelor\downloads\NewLORLELORAgent.exe"));
@@ -54,7 +54,7 @@ namespace ua.Tests
         }
 
         [Fact]
-        public void U1_WithoutServiceLogsErrorAndLeavesFiles()
+        public void WithoutServiceLogsErrorAndLeavesFiles()
         {
             RunUa();
 

@@ -8,7 +8,7 @@ namespace ut.Tests
     public class UtTests
     {
         [Fact]
-        public void V1_ReplacesTicketingWithTheDownload()
+        public void ReplacesTicketingWithTheDownload()
         {
             string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
             Directory.CreateDirectory(dir);
