@@ -13,7 +13,7 @@ Public Class FrmMain
     Dim agentID As String
     Dim mspLicense As String
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Anchors the form to the bottom-right of the working area, above the taskbar. For
         ' example, a right edge of 1920 and a width of 339 gives x = 1581.
         Me.Location = New Point(SystemInformation.WorkingArea.Right - Me.Width, SystemInformation.WorkingArea.Bottom - Me.Height)
