@@ -57,7 +57,7 @@ namespace ua
             }
             catch (Exception ex)
             {
-                LogError($"An error occurred: {ex.ToString()}  - {DateTime.Now}");
+                LogError($"An error occurred: {ex}  - {DateTime.Now}");
             }
         }
         private static void LogError(string message)
